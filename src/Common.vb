@@ -1,6 +1,6 @@
 Public Enum ItemImage
     ClosedFolder
-    OpenedFolder
+    OpenFolder
     FileExcel
     FileExcel07
     FileOther

@@ -58,8 +58,9 @@ Public Class frmSheetSelect
         Dim a_DriveArray As String() = Directory.GetLogicalDrives()
         For Each a_Drive As String In a_DriveArray
             ' "C:\" becomes the node text "C:", so FullPath gives paths like "C:\Users". Callers
-            ' append "\" because "C:" alone means the current directory on drive C.
-            Dim a_TreeNode As New TreeNode(a_Drive.Replace("\", ""), 0, 1)
+            ' append "\" because "C:" alone means the current directory on drive C. Mono's "/"
+            ' becomes "", so its paths start "\", the root under MONO_IOMAP=all.
+            Dim a_TreeNode As New TreeNode(a_Drive.Replace(Path.DirectorySeparatorChar, ""), 0, 1)
             Me.tvFolders.Nodes.Add(a_TreeNode)
             ' Only drive C is preselected. Setting SelectedNode raises AfterSelect, which loads
             ' its subfolders and file list. With no C drive, nothing is selected.
