@@ -1,0 +1,94 @@
+Imports System.IO
+Imports System.Reflection
+
+Public Class SheetSelectTests
+    ''' <summary>Raises a control's protected On... event method, as a click on it does.</summary>
+    Private Shared Sub Raise(ByVal Target As Control, ByVal Name As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
+    End Sub
+
+    ''' <summary>Selects the tree's nodes from the root down to Folder, as clicks on them do.</summary>
+    Private Shared Sub OpenFolder(ByVal Dialog As Form, ByVal Folder As String)
+        Dim Tree As TreeView = Find(Of TreeView)(Dialog, "tvFolders")
+        Dim Node As TreeNode = Tree.Nodes(0)
+        Tree.SelectedNode = Node
+        For Each Part As String In Folder.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
+            Node = Node.Nodes.Cast(Of TreeNode)().First(Function(Child) Child.Text = Part)
+            Tree.SelectedNode = Node
+        Next
+    End Sub
+
+    ''' <summary>Presses a Select button of the main form and lets Act work the dialog it opens.</summary>
+    Private Shared Sub WithDialog(ByVal Main As frmMixAssort, ByVal Button As String, ByVal Act As Action(Of Form))
+        Dim Failure As Exception = Nothing
+        Dim Timer As New Timer With {.Interval = 50}
+        AddHandler Timer.Tick,
+            Sub()
+                Dim Dialog As Form = Application.OpenForms.OfType(Of frmSheetSelect)().FirstOrDefault()
+                If Dialog Is Nothing OrElse Not Dialog.Visible Then Return
+                Timer.Stop()
+                Try
+                    Act(Dialog)
+                Catch ex As Exception
+                    Failure = ex
+                    Dialog.Close()
+                End Try
+            End Sub
+        Timer.Start()
+        Find(Of Button)(Main, Button).PerformClick()
+        Timer.Dispose()
+        If Failure IsNot Nothing Then Throw New Exception("In the dialog", Failure)
+    End Sub
+
+    <Fact>
+    Public Sub SelectPutsTheChosenBookAndSheetIntoTheMainForm()
+        Dim Folder As String = NewFolder()
+        WriteTyping(Path.Combine(Folder, "foods.xls"), "Foods", {"M1"})
+        Dim Book = OpenBook(Path.Combine(Folder, "foods.xls"))
+        Book.CreateSheet("Spare")
+        Using Stream As New FileStream(Path.Combine(Folder, "foods.xls"), FileMode.Create)
+            Book.Write(Stream)
+        End Using
+
+        Using Main As New frmMixAssort
+            Main.Show()
+            WithDialog(Main, "btnReference2",
+                Sub(Dialog)
+                    OpenFolder(Dialog, Folder)
+                    Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
+                    Files.Items.Cast(Of ListViewItem)().First(Function(Item) Item.Text = "foods.xls").Selected = True
+                    Raise(Files, "OnClick", EventArgs.Empty)
+                    Dim Sheets As ListView = Find(Of ListView)(Dialog, "lvSheets")
+                    Assert.Equal({"Foods", "Spare"}, Sheets.Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
+                    Sheets.Items(1).Selected = True
+                    Find(Of Button)(Dialog, "btnOK").PerformClick()
+                End Sub)
+            Assert.Equal(Folder.Replace("/", "\") & "\foods.xls", Find(Of TextBox)(Main, "txtSampleFile").Text)
+            Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AClickOnSizesSortsFoldersFirstThenFilesBySizeAndASecondClickReverses()
+        Dim Folder As String = NewFolder()
+        Directory.CreateDirectory(Path.Combine(Folder, "sub"))
+        File.WriteAllBytes(Path.Combine(Folder, "big.txt"), New Byte(3 * 1024) {})
+        File.WriteAllBytes(Path.Combine(Folder, "mid.txt"), New Byte(1500) {})
+        File.WriteAllBytes(Path.Combine(Folder, "small.txt"), New Byte(10) {})
+
+        Using Main As New frmMixAssort
+            Main.Show()
+            WithDialog(Main, "btnReference1",
+                Sub(Dialog)
+                    OpenFolder(Dialog, Folder)
+                    Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
+                    Dim Names As Func(Of String()) = Function() Files.Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text).ToArray()
+                    Raise(Files, "OnColumnClick", New ColumnClickEventArgs(1))
+                    Assert.Equal({"sub", "small.txt", "mid.txt", "big.txt"}, Names())
+                    Raise(Files, "OnColumnClick", New ColumnClickEventArgs(1))
+                    Assert.Equal({"big.txt", "mid.txt", "small.txt", "sub"}, Names())
+                    Find(Of Button)(Dialog, "btnCancel").PerformClick()
+                End Sub)
+        End Using
+    End Sub
+End Class
