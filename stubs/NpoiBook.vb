@@ -55,10 +55,8 @@ Public MustInherit Class NpoiBook(Of TColor)
         Return _Book.GetSheetIndex(Name)
     End Function
 
-    Public Property SheetName As String
-        Get
-            Return _Book.GetSheetName(SheetNo)
-        End Get
+    ''' <summary>Renames the current sheet.</summary>
+    Public WriteOnly Property SheetName As String
         Set(ByVal value As String)
             _Book.SetSheetName(SheetNo, value)
         End Set
