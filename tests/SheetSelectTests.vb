@@ -54,6 +54,17 @@ Public Class SheetSelectTests
             Main.Show()
             WithDialog(Main, "btnReference2",
                 Sub(Dialog)
+                    ' OK before a book is chosen is refused and the dialog stays open.
+                    Dim Closer As New Timer With {.Interval = 50}
+                    AddHandler Closer.Tick, Sub()
+                                                For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                                    If Open.GetType().Name.Contains("MessageBox") Then Open.Close()
+                                                Next
+                                            End Sub
+                    Closer.Start()
+                    Find(Of Button)(Dialog, "btnOK").PerformClick()
+                    Closer.Dispose()
+                    Assert.Equal(DialogResult.None, Dialog.DialogResult)
                     OpenFolder(Dialog, Folder)
                     Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
                     Files.Items.Cast(Of ListViewItem)().First(Function(Item) Item.Text = "foods.xls").Selected = True
