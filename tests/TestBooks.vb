@@ -69,14 +69,13 @@ Public Module TestBooks
     Private Function FillName(ByVal Style As ICellStyle) As String
         If Style.FillPattern <> FillPattern.SolidForeground Then Return ""
         Dim Xssf As XSSFCellStyle = TryCast(Style, XSSFCellStyle)
+        Dim Rgb As Byte() = If(Xssf Is Nothing, Nothing, Xssf.FillForegroundXSSFColor.RGB)
         Dim Indices As Short() = {11, 13, 22}
         Dim Colors As Drawing.Color() = {Drawing.Color.LightGreen, Drawing.Color.Yellow, Drawing.Color.Gray}
         For i As Integer = 0 To 2
-            If Xssf Is Nothing Then
-                If Style.FillForegroundColor = Indices(i) Then Return {"green", "yellow", "gray"}(i)
-            Else
-                Dim Rgb As Byte() = Xssf.FillForegroundXSSFColor.RGB
-                If Colors(i).R = Rgb(0) AndAlso Colors(i).G = Rgb(1) AndAlso Colors(i).B = Rgb(2) Then Return {"green", "yellow", "gray"}(i)
+            If If(Rgb Is Nothing, Style.FillForegroundColor = Indices(i),
+                  Colors(i).R = Rgb(0) AndAlso Colors(i).G = Rgb(1) AndAlso Colors(i).B = Rgb(2)) Then
+                Return {"green", "yellow", "gray"}(i)
             End If
         Next
         Return "other"
