@@ -62,9 +62,9 @@ Public Class frmSheetSelect
             ' becomes "", so its paths start "\", the root under MONO_IOMAP=all.
             Dim a_TreeNode As New TreeNode(a_Drive.Replace(Path.DirectorySeparatorChar, ""), 0, 1)
             Me.tvFolders.Nodes.Add(a_TreeNode)
-            ' Only drive C is preselected. Setting SelectedNode raises AfterSelect, which loads
-            ' its subfolders and file list. With no C drive, nothing is selected.
-            If a_Drive.Substring(0, 1) = "C" Then
+            ' Drive C, or Mono's root "/", is preselected. Setting SelectedNode raises AfterSelect,
+            ' which loads its subfolders and file list. With neither, nothing is selected.
+            If a_Drive.Substring(0, 1) = "C" Or a_Drive = Path.DirectorySeparatorChar Then
                 Me.tvFolders.SelectedNode = a_TreeNode
                 a_TreeNode.Collapse()
             End If

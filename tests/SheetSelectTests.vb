@@ -76,6 +76,12 @@ Public Class SheetSelectTests
                 End Sub)
             Assert.Equal(Folder.Replace("/", "\") & "\foods.xls", Find(Of TextBox)(Main, "txtSampleFile").Text)
             Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
+            ' Select again opens at the folder of the book in the field.
+            WithDialog(Main, "btnReference2",
+                Sub(Dialog)
+                    Assert.Contains("foods.xls", Find(Of ListView)(Dialog, "lvFolder").Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
+                    Find(Of Button)(Dialog, "btnCancel").PerformClick()
+                End Sub)
         End Using
     End Sub
 
