@@ -1,15 +1,15 @@
 Public Class clsSSRs
     Dim _SSR As New ArrayList
     Sub New(ByVal List As ArrayList, ByVal Blank As String, ByVal Index As Integer())
-        ' The first sample fixes the marker count; Index maps each marker position to a data
-        ' column.
+        ' Index fixes the marker count and maps each marker position to a data column, so the
+        ' rows may hold markers that Index leaves out.
         Dim TypingData As clsTypingData = List(0)
-        For pos As Integer = 0 To TypingData.Count - 1
+        For pos As Integer = 0 To Index.Length - 1
             Dim SSR As New clsSSR
             _SSR.Add(SSR)
         Next
         For Each TypingData In List
-            For Posi As Integer = 0 To TypingData.Count - 1
+            For Posi As Integer = 0 To Index.Length - 1
                 Dim Data As String = TypingData(Index(Posi)), Length As Integer
                 Dim A As Integer, B As Integer, Temp As String
                 Dim SSR As clsSSR = _SSR(Posi)
@@ -56,13 +56,13 @@ Public Class clsSSRs
     End Sub
 
     ''' <summary>
-    ''' Adds samples to the existing coding; they must not have more markers than the first list
+    ''' Adds samples to the existing coding; Index must have as many markers as the first one
     ''' had.
     ''' </summary>
     Sub Add(ByVal List As ArrayList, ByVal Blank As String, ByVal Index As Integer())
         Dim Length As Integer, A As Integer, B As Integer, Temp As String
         For Each TypingData As clsTypingData In List
-            For Posi As Integer = 0 To TypingData.Count - 1
+            For Posi As Integer = 0 To Index.Length - 1
                 Dim Data As String = TypingData(Index(Posi))
                 Dim SSR As clsSSR = _SSR(Posi)
                 Length = Len(Data)
@@ -89,14 +89,16 @@ Public Class clsSSRs
                 Loop Until A = 0
             Next
         Next
-        ' Sizes not seen before are appended unsorted and get lowercase codes from "a" in order of
-        ' first appearance; earlier codes stay unchanged.
+        ' Sizes not seen before are appended unsorted and get lowercase codes in order of first
+        ' appearance, from "a" or past the last code given; earlier codes stay unchanged.
         For Each SSR As clsSSR In _SSR
             Dim CharCode As Integer = Asc("a")
             For Each Key As Integer In SSR.Keys
                 If SSR.Item(Key) = "" Then
                     SSR.Item(Key) = Chr(CharCode)
                     CharCode += 1
+                ElseIf Asc(SSR.Item(Key)) >= CharCode Then
+                    CharCode = Asc(SSR.Item(Key)) + 1
                 End If
             Next
         Next

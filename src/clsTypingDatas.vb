@@ -23,9 +23,10 @@ Public Class clsTypingDatas
         _Version = ""
         _Blank = ""
         _Error = False
-        ' The scan ends only at a row whose column A reads "Data". L and C advance together, so
-        ' column B is read from the same row as the label.
-        Do Until Cont = True
+        ' The scan ends at a row whose column A reads "Data", or at the first empty one, which
+        ' leaves no markers and no data. L and C advance together, so column B is read from the
+        ' same row as the label.
+        Do Until Cont = True Or CStr(Xls.Pos(0, L).Value) = ""
             Select Case CStr(Xls.Pos(0, L).Value)
                 Case "Name"
                     _Name = CStr(Xls.Pos(1, C).Value)

@@ -87,20 +87,20 @@ Public Class frmMixAssort
         ' again.
         If txtMasterFile.Text <> "" And txtMasterSheet.Text <> "" And
             txtSampleFile.Text <> "" And txtSampleSheet.Text <> "" Then
-            ' Only the last four characters are compared. ".xls" selects XlsCreator, and "xlsb",
-            ' "xlsm" or "xlsx" select XlsxCreator; any other ending makes GO do nothing and show
-            ' no message.
-            Dim Extention1 As String = Strings.Right(txtMasterFile.Text, 4)
+            ' Only the last four characters are compared, lower-cased. ".xls" selects XlsCreator,
+            ' and "xlsb", "xlsm" or "xlsx" select XlsxCreator; any other ending makes GO do nothing
+            ' and show no message.
+            Dim Extention1 As String = LCase(Strings.Right(txtMasterFile.Text, 4))
 
             If Extention1 = ".xls" Then
-                Dim Extention2 As String = Strings.Right(txtSampleFile.Text, 4)
+                Dim Extention2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
                 If Extention2 = ".xls" Then
                     DataChoice()
                 ElseIf Extention2 = "xlsb" OrElse Extention2 = "xlsm" OrElse Extention2 = "xlsx" Then
                     DataChoiceXls_Xlsx()
                 End If
             ElseIf Extention1 = "xlsb" OrElse Extention1 = "xlsm" OrElse Extention1 = "xlsx" Then
-                Dim Extention2 As String = Strings.Right(txtSampleFile.Text, 4)
+                Dim Extention2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
                 If Extention2 = ".xls" Then
                     DataChoiceXlsx_Xls()
                 ElseIf Extention2 = "xlsb" OrElse Extention2 = "xlsm" OrElse Extention2 = "xlsx" Then
@@ -1111,8 +1111,8 @@ Public Class frmMixAssort
 
     ''' <summary>
     ''' Looks along row 0 of Data for the first item whose first character differs from Data.Blank.
-    ''' A leading digit there means repeat-length data that must be symbolized. The loop has no
-    ''' column bound, so row 0 must hold a non-blank item.
+    ''' A leading digit there means repeat-length data that must be symbolized. Past the last marker
+    ''' the data count as symbols.
     ''' </summary>
     Private Function IsSSR(ByVal Data As clsTypingDatas) As Boolean
         Dim EndFlag As Boolean = False
@@ -1121,7 +1121,7 @@ Public Class frmMixAssort
 
         i = 0
         j = 0
-        Do Until EndFlag
+        Do Until EndFlag Or j >= Data.MarkerCount
 
             SSRflag = Mid(Data.DataItem(i, j), 1, 1)
             If SSRflag <> Data.Blank Then
@@ -1147,7 +1147,7 @@ Public Class frmMixAssort
 
         i = 0
         j = 0
-        Do Until EndFlag
+        Do Until EndFlag Or j >= Data.MarkerCount
 
             SSRflag = Mid(Data.DataItem(i, j), 1, 1)
             If SSRflag <> Data.Blank Then
@@ -1339,7 +1339,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub SSRtoSymbol(ByRef List As clsTypingDatas, ByVal Blank As String, ByVal SSR As clsSSRs, ByVal Index As Integer())
         For Each Line1 As clsTypingData In List.Datas
-            For i = 0 To Line1.Count - 1
+            For i = 0 To Index.Length - 1
                 Dim SSR1 As clsSSR = SSR.Data(i)
                 Dim Item1 As String = Line1(Index(i))
                 Dim Len1 As Integer = Len(Item1)
@@ -1387,7 +1387,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub SSRtoSymbolXlsx(ByRef List As clsTypingDatasXlsx, ByVal Blank As String, ByVal SSR As clsSSRs, ByVal Index As Integer())
         For Each Line1 As clsTypingData In List.Datas
-            For i = 0 To Line1.Count - 1
+            For i = 0 To Index.Length - 1
                 Dim SSR1 As clsSSR = SSR.Data(i)
                 Dim Item1 As String = Line1(Index(i))
                 Dim Len1 As Integer = Len(Item1)

@@ -22,6 +22,7 @@ Partial Class frmSheetSelect
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSheetSelect))
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
+        Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.tvFolders = New System.Windows.Forms.TreeView()
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer()
@@ -50,6 +51,7 @@ Partial Class frmSheetSelect
         '
         'StatusStrip1
         '
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1})
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 461)
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Size = New System.Drawing.Size(701, 22)
@@ -250,6 +252,7 @@ Partial Class frmSheetSelect
 
     End Sub
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents pnlCommandArea As System.Windows.Forms.Panel
     Friend WithEvents tvFolders As System.Windows.Forms.TreeView

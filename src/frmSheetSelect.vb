@@ -6,9 +6,9 @@ Imports System.IO
 ''' </summary>
 Public Class frmSheetSelect
     Private sorter As FileSorter
-    Private _FilePath As String
-    Private _SheetName As String
-    Private _Type As DataType
+    Private _FilePath As String = ""
+    Private _SheetName As String = ""
+    Private _Type As DataType = DataType.Invalid
 
     Public ReadOnly Property FilePath As String
         Get
@@ -30,11 +30,10 @@ Public Class frmSheetSelect
 
     Private Sub frmSheetSelect_Load(sender As Object, e As EventArgs) _
          Handles MyBase.Load
-        ' The sorter is bound to lvFolder here, so column sorting depends on Load having run.
+        ' The sorter is bound to lvFolder here, so column sorting depends on Load having run. The
+        ' results start empty where they are declared, since Load runs inside ShowDialog, after
+        ' the preset path and sheet have been stored.
         Me.sorter = New FileSorter(Me.lvFolder)
-        Me._FilePath = ""
-        Me._SheetName = ""
-        Me._Type = DataType.Invalid
     End Sub
 
     Public Overloads Function ShowDialog(ByVal FilePath As String, _
@@ -217,7 +216,7 @@ Public Class frmSheetSelect
         ListFolderItems(e.Node.FullPath)
 
         'フォルダー名をステータスバーに表示する。
-        Me.StatusStrip1.Text = e.Node.FullPath
+        Me.ToolStripStatusLabel1.Text = e.Node.FullPath
 
     End Sub
 
@@ -276,29 +275,36 @@ Public Class frmSheetSelect
 
         'リストビュー表示更新
 
-        'フォルダ内のディレクトリを走査する。
-        For Each a_SubDir In a_DirInf.GetDirectories()
-            a_ListItem = New ListViewItem(a_SubDir.Name, 0)
-            ' The empty sub-item gives folder rows the same two columns as file rows.
-            a_ListItem.SubItems.Add("")
-            Me.lvFolder.Items.Add(a_ListItem)
-        Next
-        'フォルダー内のファイルを走査する。
-        For Each a_File In a_DirInf.GetFiles()
-            Select Case a_File.Extension
-                Case ".xls"
-                    ExcelFile = ItemImage.FileExcel
-                Case ".xlsb", ".xlsm", ".xlsx"
-                    ExcelFile = ItemImage.FileExcel07
-                Case Else
-                    ExcelFile = ItemImage.FileOther
-            End Select
-            a_ListItem = New ListViewItem(a_File.Name, ExcelFile)
-            ' Sizes are whole kilobytes, truncated. 1536 bytes shows "1 KB", and anything under
-            ' 1024 bytes shows "0 KB".
-            a_ListItem.SubItems.Add(Format(a_File.Length \ 1024, "#,0") & " KB")
-            Me.lvFolder.Items.Add(a_ListItem)
-        Next
+        ' A denied, vanished or unready folder leaves the list with what was read before the
+        ' error.
+        Try
+            'フォルダ内のディレクトリを走査する。
+            For Each a_SubDir In a_DirInf.GetDirectories()
+                a_ListItem = New ListViewItem(a_SubDir.Name, 0)
+                ' The empty sub-item gives folder rows the same two columns as file rows.
+                a_ListItem.SubItems.Add("")
+                Me.lvFolder.Items.Add(a_ListItem)
+            Next
+            'フォルダー内のファイルを走査する。
+            For Each a_File In a_DirInf.GetFiles()
+                Select Case a_File.Extension.ToLower()
+                    Case ".xls"
+                        ExcelFile = ItemImage.FileExcel
+                    Case ".xlsb", ".xlsm", ".xlsx"
+                        ExcelFile = ItemImage.FileExcel07
+                    Case Else
+                        ExcelFile = ItemImage.FileOther
+                End Select
+                a_ListItem = New ListViewItem(a_File.Name, ExcelFile)
+                ' The name is the item's key, by which FileSelect finds it.
+                a_ListItem.Name = a_File.Name
+                ' Sizes are whole kilobytes, truncated. 1536 bytes shows "1 KB", and anything under
+                ' 1024 bytes shows "0 KB".
+                a_ListItem.SubItems.Add(Format(a_File.Length \ 1024, "#,0") & " KB")
+                Me.lvFolder.Items.Add(a_ListItem)
+            Next
+        Catch ex As Exception
+        End Try
 
         'リストビュー操作を終了
         Me.lvFolder.EndUpdate()
@@ -387,9 +393,14 @@ Public Class frmSheetSelect
 
             Dim a_FilePath As String = Me.tvFolders.SelectedNode.FullPath & "\" & _
                 Me.lvFolder.SelectedItems(0).Text
+            ' A sheet chosen in another book does not carry over to this one.
+            If Me.txtFilePath.Text <> a_FilePath Then
+                Me.txtSheetName.Text = ""
+                Me._SheetName = ""
+            End If
             ListSheetItems(a_FilePath)
             'フォルダー名をステータスバーに表示する。
-            Me.StatusStrip1.Text = a_FilePath
+            Me.ToolStripStatusLabel1.Text = a_FilePath
             Me.txtFilePath.Text = a_FilePath
             Me._FilePath = a_FilePath
         End If

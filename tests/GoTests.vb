@@ -48,19 +48,44 @@ Public Class GoTests
         Assert.Equal(Expected, ReadRows(Books(1), "Foods.rst"))
     End Sub
 
-    <Fact>
-    Public Sub SsrLengthsAreCodedToLettersAndListedOnTheAlleleSheet()
+    <Theory>
+    <InlineData(".xlsx", ".xls")>
+    <InlineData(".xls", ".xlsx")>
+    Public Sub SsrLengthsAreCodedToLettersAndListedOnTheAlleleSheet(ByVal MasterExt As String, ByVal SampleExt As String)
         Dim Folder As String = NewFolder()
-        Dim Master As String = Path.Combine(Folder, "cultivars.xlsx")
-        Dim Sample As String = Path.Combine(Folder, "foods.xls")
-        WriteTyping(Master, "Cultivars", {"M1", "M2"},
-                    New String() {"CvA", "148/150", "200"}, New String() {"CvB", "150/152", "204/200"})
+        Dim Master As String = Path.Combine(Folder, "cultivars" & MasterExt)
+        Dim Sample As String = Path.Combine(Folder, "foods" & SampleExt)
+        ' M3 is only in the master, so it is left out.
+        WriteTyping(Master, "Cultivars", {"M1", "M3", "M2"},
+                    New String() {"CvA", "148/150", "300", "200"}, New String() {"CvB", "150/152", "302", "204/200"})
         WriteTyping(Sample, "Foods", {"M1", "M2"}, New String() {"Mix1", "152/148/150", "210/200/204"})
 
         Assert.Equal("*** Finish ***", RunGo(Master, "Cultivars", Sample, "Foods"))
         ' Master lengths are A, B, C from the smallest; 210, only in the sample, is "a".
         Assert.Equal({"|M1||M2", "|148|A|200|A", "|150|B|204|B", "|152|C|210|a"}, ReadRows(Sample, "Foods.allele", 6))
         Assert.Equal({"Mix1|CAB|aAB| green", "CvA|AB|A|", "CvB|BC|BA|", "Unsolved||a| gray"}, ReadRows(Sample, "Foods.rst"))
+    End Sub
+
+    <Theory>
+    <InlineData(".xls", ".xlsx")>
+    <InlineData(".xlsx", ".xls")>
+    Public Sub AMasterSheetWithoutTheDataRowLeavesEverySymbolUnsolved(ByVal MasterExt As String, ByVal SampleExt As String)
+        Dim Books As String() = MakeBooks(MasterExt, SampleExt)
+        ' The Data label is misspelled and the Blank symbol is missing.
+        Dim Book = OpenBook(Books(0))
+        Book.GetSheetAt(0).GetRow(3).GetCell(0).SetCellValue("Dat")
+        Book.GetSheetAt(0).GetRow(2).GetCell(1).SetCellValue("")
+        Using Stream As New FileStream(Books(0), FileMode.Create)
+            Book.Write(Stream)
+        End Using
+
+        Dim Message As String = Nothing
+        Dim Worker As New Threading.Thread(Sub() Message = RunGo(Books(0), "Cultivars", Books(1), "Foods")) With {.IsBackground = True}
+        Worker.Start()
+        Assert.True(Worker.Join(60000), "GO still runs after a minute")
+        Assert.Equal("*** Finish ***", Message)
+        Assert.Equal({"Mix1|CD|AB|lot 1 green", "Unsolved|CD|AB| gray", "Mix2|C|AF| green", "Unsolved|C|AF| gray"},
+                     ReadRows(Books(1), "Foods.rst"))
     End Sub
 
     <Fact>

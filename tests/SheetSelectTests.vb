@@ -40,10 +40,20 @@ Public Class SheetSelectTests
         If Failure IsNot Nothing Then Throw New Exception("In the dialog", Failure)
     End Sub
 
+    ''' <summary>Selects a book of the file list and clicks it.</summary>
+    Private Shared Sub ClickBook(ByVal Dialog As Form, ByVal Name As String)
+        Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
+        For Each Item As ListViewItem In Files.Items
+            Item.Selected = Item.Text = Name
+        Next
+        Raise(Files, "OnClick", EventArgs.Empty)
+    End Sub
+
     <Fact>
     Public Sub SelectPutsTheChosenBookAndSheetIntoTheMainForm()
         Dim Folder As String = NewFolder()
         WriteTyping(Path.Combine(Folder, "foods.xls"), "Foods", {"M1"})
+        WriteTyping(Path.Combine(Folder, "cultivars.xls"), "Cultivars", {"M1"})
         Dim Book = OpenBook(Path.Combine(Folder, "foods.xls"))
         Book.CreateSheet("Spare")
         Using Stream As New FileStream(Path.Combine(Folder, "foods.xls"), FileMode.Create)
@@ -66,22 +76,28 @@ Public Class SheetSelectTests
                     Closer.Dispose()
                     Assert.Equal(DialogResult.None, Dialog.DialogResult)
                     OpenFolder(Dialog, Folder)
-                    Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
-                    Files.Items.Cast(Of ListViewItem)().First(Function(Item) Item.Text = "foods.xls").Selected = True
-                    Raise(Files, "OnClick", EventArgs.Empty)
+                    ClickBook(Dialog, "foods.xls")
                     Dim Sheets As ListView = Find(Of ListView)(Dialog, "lvSheets")
                     Assert.Equal({"Foods", "Spare"}, Sheets.Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
+                    Sheets.Items(1).Selected = True
+                    ' Another book does not keep the sheet chosen in this one.
+                    ClickBook(Dialog, "cultivars.xls")
+                    Assert.Equal("", Find(Of TextBox)(Dialog, "txtSheetName").Text)
+                    ClickBook(Dialog, "foods.xls")
                     Sheets.Items(1).Selected = True
                     Find(Of Button)(Dialog, "btnOK").PerformClick()
                 End Sub)
             Assert.Equal(Folder.Replace("/", "\") & "\foods.xls", Find(Of TextBox)(Main, "txtSampleFile").Text)
             Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
-            ' Select again opens at the folder of the book in the field.
+            ' Select again opens at the folder of the book in the field, keeps the book and sheet,
+            ' and a click on the same book keeps the sheet for OK.
             WithDialog(Main, "btnReference2",
                 Sub(Dialog)
-                    Assert.Contains("foods.xls", Find(Of ListView)(Dialog, "lvFolder").Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
-                    Find(Of Button)(Dialog, "btnCancel").PerformClick()
+                    Assert.Equal({Folder.Replace("/", "\") & "\foods.xls", "Spare"}, {CType(Dialog, frmSheetSelect).FilePath, CType(Dialog, frmSheetSelect).SheetName})
+                    ClickBook(Dialog, "foods.xls")
+                    Find(Of Button)(Dialog, "btnOK").PerformClick()
                 End Sub)
+            Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
         End Using
     End Sub
 
@@ -104,6 +120,10 @@ Public Class SheetSelectTests
                     Assert.Equal({"sub", "small.txt", "mid.txt", "big.txt"}, Names())
                     Raise(Files, "OnColumnClick", New ColumnClickEventArgs(1))
                     Assert.Equal({"big.txt", "mid.txt", "small.txt", "sub"}, Names())
+                    ' A folder that is gone by the time it is opened lists nothing.
+                    Directory.Delete(Path.Combine(Folder, "sub"))
+                    OpenFolder(Dialog, Folder & "/sub")
+                    Assert.Empty(Names())
                     Find(Of Button)(Dialog, "btnCancel").PerformClick()
                 End Sub)
         End Using
