@@ -40,6 +40,20 @@ Public Class SheetSelectTests
         If Failure IsNot Nothing Then Throw New Exception("In the dialog", Failure)
     End Sub
 
+    ''' <summary>Presses OK, closing the message box of a refusal, and returns the dialog's result.</summary>
+    Private Shared Function PressOK(ByVal Dialog As Form) As DialogResult
+        Dim Closer As New Timer With {.Interval = 50}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                        If Open.GetType().Name.Contains("MessageBox") Then Open.Close()
+                                    Next
+                                End Sub
+        Closer.Start()
+        Find(Of Button)(Dialog, "btnOK").PerformClick()
+        Closer.Dispose()
+        Return Dialog.DialogResult
+    End Function
+
     ''' <summary>Selects a book of the file list and clicks it.</summary>
     Private Shared Sub ClickBook(ByVal Dialog As Form, ByVal Name As String)
         Dim Files As ListView = Find(Of ListView)(Dialog, "lvFolder")
@@ -65,16 +79,7 @@ Public Class SheetSelectTests
             WithDialog(Main, "btnReference2",
                 Sub(Dialog)
                     ' OK before a book is chosen is refused and the dialog stays open.
-                    Dim Closer As New Timer With {.Interval = 50}
-                    AddHandler Closer.Tick, Sub()
-                                                For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                                    If Open.GetType().Name.Contains("MessageBox") Then Open.Close()
-                                                Next
-                                            End Sub
-                    Closer.Start()
-                    Find(Of Button)(Dialog, "btnOK").PerformClick()
-                    Closer.Dispose()
-                    Assert.Equal(DialogResult.None, Dialog.DialogResult)
+                    Assert.Equal(DialogResult.None, PressOK(Dialog))
                     OpenFolder(Dialog, Folder)
                     ClickBook(Dialog, "foods.xls")
                     Dim Sheets As ListView = Find(Of ListView)(Dialog, "lvSheets")
@@ -85,7 +90,7 @@ Public Class SheetSelectTests
                     Assert.Equal("", Find(Of TextBox)(Dialog, "txtSheetName").Text)
                     ClickBook(Dialog, "foods.xls")
                     Sheets.Items(1).Selected = True
-                    Find(Of Button)(Dialog, "btnOK").PerformClick()
+                    Assert.Equal(DialogResult.OK, PressOK(Dialog))
                 End Sub)
             Assert.Equal(Folder.Replace("/", "\") & "\foods.xls", Find(Of TextBox)(Main, "txtSampleFile").Text)
             Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
@@ -93,9 +98,10 @@ Public Class SheetSelectTests
             ' and a click on the same book keeps the sheet for OK.
             WithDialog(Main, "btnReference2",
                 Sub(Dialog)
+                    Assert.Contains("foods.xls", Find(Of ListView)(Dialog, "lvFolder").Items.Cast(Of ListViewItem)().Select(Function(Item) Item.Text))
                     Assert.Equal({Folder.Replace("/", "\") & "\foods.xls", "Spare"}, {CType(Dialog, frmSheetSelect).FilePath, CType(Dialog, frmSheetSelect).SheetName})
                     ClickBook(Dialog, "foods.xls")
-                    Find(Of Button)(Dialog, "btnOK").PerformClick()
+                    Assert.Equal(DialogResult.OK, PressOK(Dialog))
                 End Sub)
             Assert.Equal("Spare", Find(Of TextBox)(Main, "txtSampleSheet").Text)
         End Using
