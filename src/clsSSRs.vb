@@ -36,8 +36,6 @@ Public Class clsSSRs
                     End If
                     If Temp <> Blank Then
                         Dim Key As Integer = Val(Temp)
-                        If Key = Nothing Then Key = Key
-
                         SSR.Add(Key)
                     End If
                 Loop Until A = 0

@@ -98,7 +98,7 @@ Public Class clsTypingDatasXlsx
                 If Wide = True Then
                     ' Converts a zero-based column index to a single letter, so only columns A to
                     ' Z can be addressed; BaseC 1, C 0 and row index 5 give "C6:C6".
-                    Range = CStr(Chr(Asc("A") + BaseC + C + 1))
+                    Range = Chr(Asc("A") + BaseC + C + 1)
                     Range = Range & Format(L + 1, "#:") & Range & Format(L + 1, "#")
                     Xlsx.Cell(Range).Attr.FontColor = Drawing.Color.Red
                     If _Error = False Then _Error = True

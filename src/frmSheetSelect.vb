@@ -362,7 +362,7 @@ Public Class frmSheetSelect
     Private Sub lvSheets_Setup()
         ' Uses the same image-index-as-kind rule. SelectedItems(0) needs an item to be selected.
         Dim a_Type As ItemImage = Me.lvFolder.SelectedItems(0).ImageIndex
-        Select Case CType(a_Type, ItemImage)
+        Select Case a_Type
             Case ItemImage.ClosedFolder, ItemImage.OpenFolder
                 Me.lvSheets.Enabled = False
                 _Type = DataType.Invalid
