@@ -59,7 +59,7 @@ Public Class frmSheetSelect
             ' "C:\" becomes the node text "C:", so FullPath gives paths like "C:\Users". Callers
             ' append "\" because "C:" alone means the current directory on drive C. Mono's "/"
             ' becomes "", so its paths start "\", the root under MONO_IOMAP=all.
-            Dim a_TreeNode As New TreeNode(a_Drive.Replace(Path.DirectorySeparatorChar, ""), 0, 1)
+            Dim a_TreeNode As New TreeNode(a_Drive.Replace(Path.DirectorySeparatorChar, ""), ItemImage.ClosedFolder, ItemImage.OpenFolder)
             Me.tvFolders.Nodes.Add(a_TreeNode)
             ' Drive C, or Mono's root "/", is preselected. Setting SelectedNode raises AfterSelect,
             ' which loads its subfolders and file list. With neither, nothing is selected.
@@ -87,7 +87,7 @@ Public Class frmSheetSelect
 
             'サブフォルダの走査
             For Each a_DirInf In a_DirInf.GetDirectories
-                a_TreeNode = New TreeNode(a_DirInf.Name, 0, 1)
+                a_TreeNode = New TreeNode(a_DirInf.Name, ItemImage.ClosedFolder, ItemImage.OpenFolder)
                 ParentNode.Nodes.Add(a_TreeNode)
             Next
         Catch ex As Exception
@@ -280,7 +280,7 @@ Public Class frmSheetSelect
         Try
             'フォルダ内のディレクトリを走査する。
             For Each a_SubDir In a_DirInf.GetDirectories()
-                a_ListItem = New ListViewItem(a_SubDir.Name, 0)
+                a_ListItem = New ListViewItem(a_SubDir.Name, ItemImage.ClosedFolder)
                 ' The empty sub-item gives folder rows the same two columns as file rows.
                 a_ListItem.SubItems.Add("")
                 Me.lvFolder.Items.Add(a_ListItem)
@@ -457,7 +457,7 @@ Public Class frmSheetSelect
                         For a_sheet = 0 To .SheetCount - 1
 
                             a_Item = New ListViewItem( _
-                                            .SheetName2(a_sheet), 5)
+                                            .SheetName2(a_sheet), ItemImage.Sheet)
                             Me.lvSheets.Items.Add(a_Item)
                         Next a_sheet
 
@@ -481,7 +481,7 @@ Public Class frmSheetSelect
                         For a_sheet = 0 To .SheetCount - 1
 
                             a_Item = New ListViewItem( _
-                                            .SheetName2(a_sheet), 5)
+                                            .SheetName2(a_sheet), ItemImage.Sheet)
                             Me.lvSheets.Items.Add(a_Item)
                         Next a_sheet
 
