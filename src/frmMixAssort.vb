@@ -23,34 +23,21 @@ Public Class frmMixAssort
     ''' back.
     ''' </summary>
     Private Sub frmCulAssort_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Key1 As String, Key2 As String, Key3 As String, Key4 As String
-
-        Key1 = My.Settings.MasterFile
-        Key2 = My.Settings.MasterSheet
-        Key3 = My.Settings.SampleFile
-        Key4 = My.Settings.SampleSheet
-
-        txtMasterFile.Text = Key1
-        txtMasterSheet.Text = Key2
-        txtSampleFile.Text = Key3
-        txtSampleSheet.Text = Key4
+        txtMasterFile.Text = My.Settings.MasterFile
+        txtMasterSheet.Text = My.Settings.MasterSheet
+        txtSampleFile.Text = My.Settings.SampleFile
+        txtSampleSheet.Text = My.Settings.SampleSheet
 
         lblMessage.Text = "I am wake up."
         lblMessage.Refresh()
     End Sub
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
-        Dim Key1 As String, Key2 As String, Key3 As String, Key4 As String
-
-        Key1 = txtMasterFile.Text
-        Key2 = txtMasterSheet.Text
-        Key3 = txtSampleFile.Text
-        Key4 = txtSampleSheet.Text
         ' Saved before Close so the next start reloads these values.
-        My.Settings.MasterFile = Key1
-        My.Settings.MasterSheet = Key2
-        My.Settings.SampleFile = Key3
-        My.Settings.SampleSheet = Key4
+        My.Settings.MasterFile = txtMasterFile.Text
+        My.Settings.MasterSheet = txtMasterSheet.Text
+        My.Settings.SampleFile = txtSampleFile.Text
+        My.Settings.SampleSheet = txtSampleSheet.Text
         My.Settings.Save()
 
         Me.Close()
@@ -120,7 +107,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub DataChoice()
         Dim Blank As String
-        Dim i, j, FinalRow, IdArray(), Index() As Integer
+        Dim i, j, IdArray(), Index() As Integer
         Dim Sheet As String
         Dim Book As New ExcelCreator.XlsCreator
 
@@ -162,8 +149,7 @@ Public Class frmMixAssort
         Book.KeyWord = "+***********+"
 
         Book.OpenBook(txtMasterFile.Text, "")
-        Dim MasterNo As Integer = Book.SheetNo2(txtMasterSheet.Text)
-        Book.SheetNo = MasterNo
+        Book.SheetNo = Book.SheetNo2(txtMasterSheet.Text)
         ' Master data is read into memory here, so its book can be closed before the same creator
         ' opens the sample.
         Dim Master As New clsTypingDatas(Book)
@@ -182,8 +168,7 @@ Public Class frmMixAssort
         lblMessage.Refresh()
 
         Book.OpenBook(txtSampleFile.Text, "")
-        Dim SampleNo As Integer = Book.SheetNo2(txtSampleSheet.Text)
-        Book.SheetNo = SampleNo
+        Book.SheetNo = Book.SheetNo2(txtSampleSheet.Text)
         ' The sample book stays open until the end because the result sheets are written into it.
         Dim Sample As New clsTypingDatas(Book)
 
@@ -229,13 +214,11 @@ Public Class frmMixAssort
             If i > -1 Then
                 Book.DelSheet(i, 1)
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             Else
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             End If
             Book.Pos(0, 0).Value = "Master Data"
@@ -279,13 +262,11 @@ Public Class frmMixAssort
         If i > -1 Then
             Book.DelSheet(i, 1)
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         Else
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         End If
         Book.Pos(0, 0).Value = "Master Data"
@@ -392,7 +373,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub DataChoiceXlsx()
         Dim Blank As String
-        Dim i, j, FinalRow, IdArray(), Index() As Integer
+        Dim i, j, IdArray(), Index() As Integer
         Dim Sheet As String
         Dim Book As New AdvanceSoftware.ExcelCreator.Xlsx.XlsxCreator
 
@@ -432,8 +413,7 @@ Public Class frmMixAssort
         Book.Keyword = "+***********+"
 
         Book.OpenBook(txtMasterFile.Text, "")
-        Dim MasterNo As Integer = Book.SheetNo2(txtMasterSheet.Text)
-        Book.SheetNo = MasterNo
+        Book.SheetNo = Book.SheetNo2(txtMasterSheet.Text)
         Dim Master As New clsTypingDatasXlsx(Book)
         Blank = Master.Blank
 
@@ -449,8 +429,7 @@ Public Class frmMixAssort
         lblMessage.Refresh()
 
         Book.OpenBook(txtSampleFile.Text, "")
-        Dim SampleNo As Integer = Book.SheetNo2(txtSampleSheet.Text)
-        Book.SheetNo = SampleNo
+        Book.SheetNo = Book.SheetNo2(txtSampleSheet.Text)
         Dim Sample As New clsTypingDatasXlsx(Book)
 
         If Sample.IsError Then
@@ -484,13 +463,11 @@ Public Class frmMixAssort
             If i > -1 Then
                 Book.DeleteSheet(i, 1)
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             Else
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             End If
             Book.Pos(0, 0).Value = "Master Data"
@@ -530,13 +507,11 @@ Public Class frmMixAssort
         If i > -1 Then
             Book.DeleteSheet(i, 1)
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         Else
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         End If
         Book.Pos(0, 0).Value = "Master Data"
@@ -631,7 +606,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub DataChoiceXls_Xlsx()
         Dim Blank As String
-        Dim i, j, FinalRow, IdArray(), Index() As Integer
+        Dim i, j, IdArray(), Index() As Integer
         Dim Sheet As String
         Dim Book As New AdvanceSoftware.ExcelCreator.Xlsx.XlsxCreator
         Dim Book2 As New ExcelCreator.XlsCreator
@@ -672,8 +647,7 @@ Public Class frmMixAssort
         Book2.KeyWord = "+***********+"
 
         Book2.OpenBook(txtMasterFile.Text, "")
-        Dim MasterNo As Integer = Book2.SheetNo2(txtMasterSheet.Text)
-        Book2.SheetNo = MasterNo
+        Book2.SheetNo = Book2.SheetNo2(txtMasterSheet.Text)
         Dim Master As New clsTypingDatas(Book2)
         Blank = Master.Blank
 
@@ -691,8 +665,7 @@ Public Class frmMixAssort
         Book.Keyword = "+***********+"
 
         Book.OpenBook(txtSampleFile.Text, "")
-        Dim SampleNo As Integer = Book.SheetNo2(txtSampleSheet.Text)
-        Book.SheetNo = SampleNo
+        Book.SheetNo = Book.SheetNo2(txtSampleSheet.Text)
         Dim Sample As New clsTypingDatasXlsx(Book)
 
         If Sample.IsError Then
@@ -726,13 +699,11 @@ Public Class frmMixAssort
             If i > -1 Then
                 Book.DeleteSheet(i, 1)
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             Else
                 Book.AddSheet(1)
-                FinalRow = Book.SheetCount
-                Book.SheetNo = FinalRow - 1
+                Book.SheetNo = Book.SheetCount - 1
                 Book.SheetName = Sheet
             End If
             Book.Pos(0, 0).Value = "Master Data"
@@ -772,13 +743,11 @@ Public Class frmMixAssort
         If i > -1 Then
             Book.DeleteSheet(i, 1)
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         Else
             Book.AddSheet(1)
-            FinalRow = Book.SheetCount
-            Book.SheetNo = FinalRow - 1
+            Book.SheetNo = Book.SheetCount - 1
             Book.SheetName = Sheet
         End If
         Book.Pos(0, 0).Value = "Master Data"
@@ -873,7 +842,7 @@ Public Class frmMixAssort
     ''' </summary>
     Private Sub DataChoiceXlsx_Xls()
         Dim Blank As String
-        Dim i, j, FinalRow, IdArray(), Index() As Integer
+        Dim i, j, IdArray(), Index() As Integer
         Dim Sheet As String
         Dim Book As New AdvanceSoftware.ExcelCreator.Xlsx.XlsxCreator
         Dim Book2 As New ExcelCreator.XlsCreator
@@ -914,8 +883,7 @@ Public Class frmMixAssort
         Book.Keyword = "+***********+"
 
         Book.OpenBook(txtMasterFile.Text, "")
-        Dim MasterNo As Integer = Book.SheetNo2(txtMasterSheet.Text)
-        Book.SheetNo = MasterNo
+        Book.SheetNo = Book.SheetNo2(txtMasterSheet.Text)
         Dim Master As New clsTypingDatasXlsx(Book)
         Blank = Master.Blank
 
@@ -933,8 +901,7 @@ Public Class frmMixAssort
         Book2.KeyWord = "+***********+"
 
         Book2.OpenBook(txtSampleFile.Text, "")
-        Dim SampleNo As Integer = Book2.SheetNo2(txtSampleSheet.Text)
-        Book2.SheetNo = SampleNo
+        Book2.SheetNo = Book2.SheetNo2(txtSampleSheet.Text)
         Dim Sample As New clsTypingDatas(Book2)
 
         If Sample.IsError Then
@@ -968,13 +935,11 @@ Public Class frmMixAssort
             If i > -1 Then
                 Book2.DelSheet(i, 1)
                 Book2.AddSheet(1)
-                FinalRow = Book2.SheetCount
-                Book2.SheetNo = FinalRow - 1
+                Book2.SheetNo = Book2.SheetCount - 1
                 Book2.SheetName = Sheet
             Else
                 Book2.AddSheet(1)
-                FinalRow = Book2.SheetCount
-                Book2.SheetNo = FinalRow - 1
+                Book2.SheetNo = Book2.SheetCount - 1
                 Book2.SheetName = Sheet
             End If
             Book2.Pos(0, 0).Value = "Master Data"
@@ -1014,13 +979,11 @@ Public Class frmMixAssort
         If i > -1 Then
             Book2.DelSheet(i, 1)
             Book2.AddSheet(1)
-            FinalRow = Book2.SheetCount
-            Book2.SheetNo = FinalRow - 1
+            Book2.SheetNo = Book2.SheetCount - 1
             Book2.SheetName = Sheet
         Else
             Book2.AddSheet(1)
-            FinalRow = Book2.SheetCount
-            Book2.SheetNo = FinalRow - 1
+            Book2.SheetNo = Book2.SheetCount - 1
             Book2.SheetName = Sheet
         End If
         Book2.Pos(0, 0).Value = "Master Data"
