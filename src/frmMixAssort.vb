@@ -77,20 +77,20 @@ Public Class frmMixAssort
             ' Only the last four characters are compared, lower-cased. ".xls" selects XlsCreator,
             ' and "xlsb", "xlsm" or "xlsx" select XlsxCreator; any other ending makes GO do nothing
             ' and show no message.
-            Dim Extention1 As String = LCase(Strings.Right(txtMasterFile.Text, 4))
+            Dim Extension1 As String = LCase(Strings.Right(txtMasterFile.Text, 4))
 
-            If Extention1 = ".xls" Then
-                Dim Extention2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
-                If Extention2 = ".xls" Then
+            If Extension1 = ".xls" Then
+                Dim Extension2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
+                If Extension2 = ".xls" Then
                     DataChoice()
-                ElseIf Extention2 = "xlsb" OrElse Extention2 = "xlsm" OrElse Extention2 = "xlsx" Then
+                ElseIf Extension2 = "xlsb" OrElse Extension2 = "xlsm" OrElse Extension2 = "xlsx" Then
                     DataChoiceXls_Xlsx()
                 End If
-            ElseIf Extention1 = "xlsb" OrElse Extention1 = "xlsm" OrElse Extention1 = "xlsx" Then
-                Dim Extention2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
-                If Extention2 = ".xls" Then
+            ElseIf Extension1 = "xlsb" OrElse Extension1 = "xlsm" OrElse Extension1 = "xlsx" Then
+                Dim Extension2 As String = LCase(Strings.Right(txtSampleFile.Text, 4))
+                If Extension2 = ".xls" Then
                     DataChoiceXlsx_Xls()
-                ElseIf Extention2 = "xlsb" OrElse Extention2 = "xlsm" OrElse Extention2 = "xlsx" Then
+                ElseIf Extension2 = "xlsb" OrElse Extension2 = "xlsm" OrElse Extension2 = "xlsx" Then
                     DataChoiceXlsx()
                 End If
             End If
@@ -230,26 +230,25 @@ Public Class frmMixAssort
             Book.Pos(0, 3).Value = "Version"
             Book.Pos(1, 3).Value = Sample.Version
 
-            Dim Line As Integer = 3
-            Dim Col As Integer
+            Dim Col As Integer = 3
+            Dim Row As Integer
             j = 0
-            ' Pos takes (column, row), as the header cells in A1:B4 show, so Line here steps
-            ' across columns. Each marker gets a pair of columns, lengths on the left and their
-            ' symbols on the right, starting at row 6. Entry j of SsrData.List is taken to be
-            ' sample marker j.
-            For Each Key As clsSSR In SsrData.List
-                Col = 6
+            ' Pos takes (column, row), as the header cells in A1:B4 show. Each marker gets a pair of
+            ' columns, lengths on the left and their symbols on the right, starting at row 6. Entry j
+            ' of SsrData.List is taken to be sample marker j.
+            For Each SSR As clsSSR In SsrData.List
+                Row = 6
 
-                Book.Pos(Line - 1, Col - 1).Value = Sample(j)
-                Col += 1
+                Book.Pos(Col - 1, Row - 1).Value = Sample(j)
+                Row += 1
 
-                For Each i In Key.Keys
-                    Book.Pos(Line - 1, Col - 1).Value = i
-                    Book.Pos(Line, Col - 1).Value = Key(i)
-                    Col += 1
+                For Each i In SSR.Keys
+                    Book.Pos(Col - 1, Row - 1).Value = i
+                    Book.Pos(Col, Row - 1).Value = SSR(i)
+                    Row += 1
                 Next
                 j += 1
-                Line += 2
+                Col += 2
             Next
         End If
 
@@ -290,7 +289,7 @@ Public Class frmMixAssort
 
         ' For each sample, collect every cultivar whose symbols all fit the sample. Then print the
         ' sample in light green, followed by either the unsolved layout or the yellow/plain split.
-        For Each Iamge As clsTypingData In Sample.Datas
+        For Each Image As clsTypingData In Sample.Datas
             Dim Flg() As String
             Dim FlgClass As New System.Collections.ArrayList
 
@@ -298,7 +297,7 @@ Public Class frmMixAssort
 
             'validate target lines and make judge factors by using per column
             For Each TestData As clsTypingData In Master.Datas
-                If MatchTest(Iamge, TestData, Index, Blank) Then
+                If MatchTest(Image, TestData, Index, Blank) Then
                     For i = 0 To Index.Length - 1
                         Flg(i) = AddElement(Flg(i), TestData(Index(i)))
                     Next
@@ -307,21 +306,21 @@ Public Class frmMixAssort
                 End If
             Next
 
-            ImageOut(Iamge, IdArray, Book, Lin, ColorLightGreen)
+            ImageOut(Image, IdArray, Book, Lin, ColorLightGreen)
             Lin += 1
 
             'judge the collimation of part-factors
-            Dim Unsolution As New clsTypingData("Unsolved")
+            Dim Unsolved As New clsTypingData("Unsolved")
             ' Some sample symbols are explained by no candidate. All candidates are listed
             ' unpainted, and a gray "Unsolved" row shows the leftover symbols in sample marker
             ' order.
-            If UnsolvedFactor(Iamge, Flg, Unsolution) Then
-                For Each Memo As clsTypingData In FlgClass
-                    ImageOut(Memo, Index, Book, Lin, ColorNone)
+            If UnsolvedFactor(Image, Flg, Unsolved) Then
+                For Each TestData As clsTypingData In FlgClass
+                    ImageOut(TestData, Index, Book, Lin, ColorNone)
                     Lin += 1
                 Next
 
-                ImageOut(Unsolution, IdArray, Book, Lin, ColorGray)
+                ImageOut(Unsolved, IdArray, Book, Lin, ColorGray)
                 Lin += 1
             Else 'uniform judge factor class
                 ' Otherwise, candidates carrying any symbol found in Factor.GetUnique for that
@@ -331,30 +330,30 @@ Public Class frmMixAssort
 
                 Dim F1 As New System.Collections.ArrayList
                 Dim F2 As New System.Collections.ArrayList
-                For Each Memo As clsTypingData In FlgClass
+                For Each TestData As clsTypingData In FlgClass
                     Dim MatchF As Boolean = False
 
                     For i = 0 To Index.Length - 1
-                        If InStrOr(Unique(Index(i)), Memo(Index(i))) Then
+                        If InStrOr(Unique(Index(i)), TestData(Index(i))) Then
                             MatchF = True
                             ' Setting i past the end stops the marker loop at the first hit.
                             i = Index.Length
                         End If
                     Next
                     If MatchF Then
-                        F1.Add(Memo)
+                        F1.Add(TestData)
                     Else
-                        F2.Add(Memo)
+                        F2.Add(TestData)
                     End If
                 Next
 
-                For Each Memo As clsTypingData In F1
-                    ImageOut(Memo, Index, Book, Lin, ColorYellow)
+                For Each TestData As clsTypingData In F1
+                    ImageOut(TestData, Index, Book, Lin, ColorYellow)
                     Lin += 1
                 Next
 
-                For Each Memo As clsTypingData In F2
-                    ImageOut(Memo, Index, Book, Lin, ColorNone)
+                For Each TestData As clsTypingData In F2
+                    ImageOut(TestData, Index, Book, Lin, ColorNone)
                     Lin += 1
                 Next
             End If
@@ -479,22 +478,22 @@ Public Class frmMixAssort
             Book.Pos(0, 3).Value = "Version"
             Book.Pos(1, 3).Value = Sample.Version
 
-            Dim Line As Integer = 3
-            Dim Col As Integer
+            Dim Col As Integer = 3
+            Dim Row As Integer
             j = 0
-            For Each Key As clsSSR In SsrData.List
-                Col = 6
+            For Each SSR As clsSSR In SsrData.List
+                Row = 6
 
-                Book.Pos(Line - 1, Col - 1).Value = Sample(j)
-                Col += 1
+                Book.Pos(Col - 1, Row - 1).Value = Sample(j)
+                Row += 1
 
-                For Each i In Key.Keys
-                    Book.Pos(Line - 1, Col - 1).Value = i
-                    Book.Pos(Line, Col - 1).Value = Key(i)
-                    Col += 1
+                For Each i In SSR.Keys
+                    Book.Pos(Col - 1, Row - 1).Value = i
+                    Book.Pos(Col, Row - 1).Value = SSR(i)
+                    Row += 1
                 Next
                 j += 1
-                Line += 2
+                Col += 2
             Next
         End If
 
@@ -529,7 +528,7 @@ Public Class frmMixAssort
 
         Lin += 2
 
-        For Each Iamge As clsTypingData In Sample.Datas
+        For Each Image As clsTypingData In Sample.Datas
             Dim Flg() As String
             Dim FlgClass As New System.Collections.ArrayList
 
@@ -537,7 +536,7 @@ Public Class frmMixAssort
 
             'validate target lines and make judge factors by using per column
             For Each TestData As clsTypingData In Master.Datas
-                If MatchTest(Iamge, TestData, Index, Blank) Then
+                If MatchTest(Image, TestData, Index, Blank) Then
                     For i = 0 To Index.Length - 1
                         Flg(i) = AddElement(Flg(i), TestData(Index(i)))
                     Next
@@ -546,18 +545,18 @@ Public Class frmMixAssort
                 End If
             Next
 
-            ImageOutXlsx(Iamge, IdArray, Book, Lin, Color.LightGreen)
+            ImageOutXlsx(Image, IdArray, Book, Lin, Color.LightGreen)
             Lin += 1
 
             'judge the collimation of part-factors
-            Dim Unsolution As New clsTypingData("Unsolved")
-            If UnsolvedFactor(Iamge, Flg, Unsolution) Then
-                For Each Memo As clsTypingData In FlgClass
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.White)
+            Dim Unsolved As New clsTypingData("Unsolved")
+            If UnsolvedFactor(Image, Flg, Unsolved) Then
+                For Each TestData As clsTypingData In FlgClass
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.White)
                     Lin += 1
                 Next
 
-                ImageOutXlsx(Unsolution, IdArray, Book, Lin, Color.Gray)
+                ImageOutXlsx(Unsolved, IdArray, Book, Lin, Color.Gray)
                 Lin += 1
             Else 'uniform judge factor class
                 Dim Factor As New clsAlleles(FlgClass, Blank, False)
@@ -565,29 +564,29 @@ Public Class frmMixAssort
 
                 Dim F1 As New System.Collections.ArrayList
                 Dim F2 As New System.Collections.ArrayList
-                For Each Memo As clsTypingData In FlgClass
+                For Each TestData As clsTypingData In FlgClass
                     Dim MatchF As Boolean = False
 
                     For i = 0 To Index.Length - 1
-                        If InStrOr(Unique(Index(i)), Memo(Index(i))) Then
+                        If InStrOr(Unique(Index(i)), TestData(Index(i))) Then
                             MatchF = True
                             i = Index.Length
                         End If
                     Next
                     If MatchF Then
-                        F1.Add(Memo)
+                        F1.Add(TestData)
                     Else
-                        F2.Add(Memo)
+                        F2.Add(TestData)
                     End If
                 Next
 
-                For Each Memo As clsTypingData In F1
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.Yellow)
+                For Each TestData As clsTypingData In F1
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.Yellow)
                     Lin += 1
                 Next
 
-                For Each Memo As clsTypingData In F2
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.White)
+                For Each TestData As clsTypingData In F2
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.White)
                     Lin += 1
                 Next
             End If
@@ -715,22 +714,22 @@ Public Class frmMixAssort
             Book.Pos(0, 3).Value = "Version"
             Book.Pos(1, 3).Value = Sample.Version
 
-            Dim Line As Integer = 3
-            Dim Col As Integer
+            Dim Col As Integer = 3
+            Dim Row As Integer
             j = 0
-            For Each Key As clsSSR In SsrData.List
-                Col = 6
+            For Each SSR As clsSSR In SsrData.List
+                Row = 6
 
-                Book.Pos(Line - 1, Col - 1).Value = Sample(j)
-                Col += 1
+                Book.Pos(Col - 1, Row - 1).Value = Sample(j)
+                Row += 1
 
-                For Each i In Key.Keys
-                    Book.Pos(Line - 1, Col - 1).Value = i
-                    Book.Pos(Line, Col - 1).Value = Key(i)
-                    Col += 1
+                For Each i In SSR.Keys
+                    Book.Pos(Col - 1, Row - 1).Value = i
+                    Book.Pos(Col, Row - 1).Value = SSR(i)
+                    Row += 1
                 Next
                 j += 1
-                Line += 2
+                Col += 2
             Next
         End If
 
@@ -765,7 +764,7 @@ Public Class frmMixAssort
 
         Lin += 2
 
-        For Each Iamge As clsTypingData In Sample.Datas
+        For Each Image As clsTypingData In Sample.Datas
             Dim Flg() As String
             Dim FlgClass As New System.Collections.ArrayList
 
@@ -773,7 +772,7 @@ Public Class frmMixAssort
 
             'validate target lines and make judge factors by using per column
             For Each TestData As clsTypingData In Master.Datas
-                If MatchTest(Iamge, TestData, Index, Blank) Then
+                If MatchTest(Image, TestData, Index, Blank) Then
                     For i = 0 To Index.Length - 1
                         Flg(i) = AddElement(Flg(i), TestData(Index(i)))
                     Next
@@ -782,18 +781,18 @@ Public Class frmMixAssort
                 End If
             Next
 
-            ImageOutXlsx(Iamge, IdArray, Book, Lin, Color.LightGreen)
+            ImageOutXlsx(Image, IdArray, Book, Lin, Color.LightGreen)
             Lin += 1
 
             'judge the collimation of part-factors
-            Dim Unsolution As New clsTypingData("Unsolved")
-            If UnsolvedFactor(Iamge, Flg, Unsolution) Then
-                For Each Memo As clsTypingData In FlgClass
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.White)
+            Dim Unsolved As New clsTypingData("Unsolved")
+            If UnsolvedFactor(Image, Flg, Unsolved) Then
+                For Each TestData As clsTypingData In FlgClass
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.White)
                     Lin += 1
                 Next
 
-                ImageOutXlsx(Unsolution, IdArray, Book, Lin, Color.Gray)
+                ImageOutXlsx(Unsolved, IdArray, Book, Lin, Color.Gray)
                 Lin += 1
             Else 'uniform judge factor class
                 Dim Factor As New clsAlleles(FlgClass, Blank, False)
@@ -801,29 +800,29 @@ Public Class frmMixAssort
 
                 Dim F1 As New System.Collections.ArrayList
                 Dim F2 As New System.Collections.ArrayList
-                For Each Memo As clsTypingData In FlgClass
+                For Each TestData As clsTypingData In FlgClass
                     Dim MatchF As Boolean = False
 
                     For i = 0 To Index.Length - 1
-                        If InStrOr(Unique(Index(i)), Memo(Index(i))) Then
+                        If InStrOr(Unique(Index(i)), TestData(Index(i))) Then
                             MatchF = True
                             i = Index.Length
                         End If
                     Next
                     If MatchF Then
-                        F1.Add(Memo)
+                        F1.Add(TestData)
                     Else
-                        F2.Add(Memo)
+                        F2.Add(TestData)
                     End If
                 Next
 
-                For Each Memo As clsTypingData In F1
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.Yellow)
+                For Each TestData As clsTypingData In F1
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.Yellow)
                     Lin += 1
                 Next
 
-                For Each Memo As clsTypingData In F2
-                    ImageOutXlsx(Memo, Index, Book, Lin, Color.White)
+                For Each TestData As clsTypingData In F2
+                    ImageOutXlsx(TestData, Index, Book, Lin, Color.White)
                     Lin += 1
                 Next
             End If
@@ -951,22 +950,22 @@ Public Class frmMixAssort
             Book2.Pos(0, 3).Value = "Version"
             Book2.Pos(1, 3).Value = Sample.Version
 
-            Dim Line As Integer = 3
-            Dim Col As Integer
+            Dim Col As Integer = 3
+            Dim Row As Integer
             j = 0
-            For Each Key As clsSSR In SsrData.List
-                Col = 6
+            For Each SSR As clsSSR In SsrData.List
+                Row = 6
 
-                Book2.Pos(Line - 1, Col - 1).Value = Sample(j)
-                Col += 1
+                Book2.Pos(Col - 1, Row - 1).Value = Sample(j)
+                Row += 1
 
-                For Each i In Key.Keys
-                    Book2.Pos(Line - 1, Col - 1).Value = i
-                    Book2.Pos(Line, Col - 1).Value = Key(i)
-                    Col += 1
+                For Each i In SSR.Keys
+                    Book2.Pos(Col - 1, Row - 1).Value = i
+                    Book2.Pos(Col, Row - 1).Value = SSR(i)
+                    Row += 1
                 Next
                 j += 1
-                Line += 2
+                Col += 2
             Next
         End If
 
@@ -1001,7 +1000,7 @@ Public Class frmMixAssort
 
         Lin += 2
 
-        For Each Iamge As clsTypingData In Sample.Datas
+        For Each Image As clsTypingData In Sample.Datas
             Dim Flg() As String
             Dim FlgClass As New System.Collections.ArrayList
 
@@ -1009,7 +1008,7 @@ Public Class frmMixAssort
 
             'validate target lines and make judge factors by using per column
             For Each TestData As clsTypingData In Master.Datas
-                If MatchTest(Iamge, TestData, Index, Blank) Then
+                If MatchTest(Image, TestData, Index, Blank) Then
                     For i = 0 To Index.Length - 1
                         Flg(i) = AddElement(Flg(i), TestData(Index(i)))
                     Next
@@ -1018,18 +1017,18 @@ Public Class frmMixAssort
                 End If
             Next
 
-            ImageOut(Iamge, IdArray, Book2, Lin, ColorLightGreen)
+            ImageOut(Image, IdArray, Book2, Lin, ColorLightGreen)
             Lin += 1
 
             'judge the collimation of part-factors
-            Dim Unsolution As New clsTypingData("Unsolved")
-            If UnsolvedFactor(Iamge, Flg, Unsolution) Then
-                For Each Memo As clsTypingData In FlgClass
-                    ImageOut(Memo, Index, Book2, Lin, ColorNone)
+            Dim Unsolved As New clsTypingData("Unsolved")
+            If UnsolvedFactor(Image, Flg, Unsolved) Then
+                For Each TestData As clsTypingData In FlgClass
+                    ImageOut(TestData, Index, Book2, Lin, ColorNone)
                     Lin += 1
                 Next
 
-                ImageOut(Unsolution, IdArray, Book2, Lin, ColorGray)
+                ImageOut(Unsolved, IdArray, Book2, Lin, ColorGray)
                 Lin += 1
             Else 'uniform judge factor class
                 Dim Factor As New clsAlleles(FlgClass, Blank, False)
@@ -1037,29 +1036,29 @@ Public Class frmMixAssort
 
                 Dim F1 As New System.Collections.ArrayList
                 Dim F2 As New System.Collections.ArrayList
-                For Each Memo As clsTypingData In FlgClass
+                For Each TestData As clsTypingData In FlgClass
                     Dim MatchF As Boolean = False
 
                     For i = 0 To Index.Length - 1
-                        If InStrOr(Unique(Index(i)), Memo(Index(i))) Then
+                        If InStrOr(Unique(Index(i)), TestData(Index(i))) Then
                             MatchF = True
                             i = Index.Length
                         End If
                     Next
                     If MatchF Then
-                        F1.Add(Memo)
+                        F1.Add(TestData)
                     Else
-                        F2.Add(Memo)
+                        F2.Add(TestData)
                     End If
                 Next
 
-                For Each Memo As clsTypingData In F1
-                    ImageOut(Memo, Index, Book2, Lin, ColorYellow)
+                For Each TestData As clsTypingData In F1
+                    ImageOut(TestData, Index, Book2, Lin, ColorYellow)
                     Lin += 1
                 Next
 
-                For Each Memo As clsTypingData In F2
-                    ImageOut(Memo, Index, Book2, Lin, ColorNone)
+                For Each TestData As clsTypingData In F2
+                    ImageOut(TestData, Index, Book2, Lin, ColorNone)
                     Lin += 1
                 Next
             End If
@@ -1141,8 +1140,8 @@ Public Class frmMixAssort
             ' Paints from B through the memo column on this row. For Line = 8 and 5 markers this
             ' gives "B8:H8": H is A + 5 + 2, the column after the markers in C..G. Only single
             ' letters are built, so this holds for up to 23 markers.
-            Dim Location5 As String = Format(Line, "B#:") & Chr(AscW("A") + Index.Length + 2) & Format(Line, "#")
-            Xls.Cell(Location5).Attr.BackColor = CellColor
+            Dim Range As String = Format(Line, "B#:") & Chr(AscW("A") + Index.Length + 2) & Format(Line, "#")
+            Xls.Cell(Range).Attr.BackColor = CellColor
         End If
 
         Col = 2
@@ -1163,8 +1162,8 @@ Public Class frmMixAssort
         Dim Col As Integer
 
         If CellColor <> Color.White Then
-            Dim Location5 As String = Format(Line, "B#:") & Chr(AscW("A") + Index.Length + 2) & Format(Line, "#")
-            Xlsx.Cell(Location5).Attr.BackColor = CellColor
+            Dim Range As String = Format(Line, "B#:") & Chr(AscW("A") + Index.Length + 2) & Format(Line, "#")
+            Xlsx.Cell(Range).Attr.BackColor = CellColor
         End If
 
         Col = 2
