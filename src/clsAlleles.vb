@@ -9,7 +9,7 @@ Public Class clsAlleles
         Next
         For Each TypingData In List
             For index As Integer = 0 To TypingData.Count - 1
-                Dim Data As String = TypingData(index), Temp As String, Length As Integer
+                Dim Data As String = TypingData(index), Temp As String
                 ' Without Repeat each symbol counts once per sample, keeping only its last
                 ' occurrence, so "ABA" becomes "BA".
                 If Repeat Then
@@ -24,8 +24,7 @@ Public Class clsAlleles
                     Next
                 End If
                 Dim Allele As clsAllele = _Allele(index)
-                Length = Len(Temp)
-                For posi As Integer = 1 To Length
+                For posi As Integer = 1 To Len(Temp)
                     Dim Symbol As String = Mid(Temp, posi, 1)
                     ' Characters equal to Blank are not tallied.
                     If Symbol <> Blank Then Allele.Add(Symbol)
